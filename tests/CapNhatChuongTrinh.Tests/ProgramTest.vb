@@ -1,10 +1,7 @@
 ' Every test rewrites the one Config.ini beside the exe, so none runs beside another.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>
-''' Base of the tests: each rewrites Config.ini beside the exe, which Dispose puts back, together
-''' with removing every folder and file the test made or had the program make.
-''' </summary>
+''' <summary>Dispose puts back the Config.ini beside the exe and removes what the test made.</summary>
 Public MustInherit Class ProgramTest
     Implements IDisposable
 
@@ -13,25 +10,23 @@ Public MustInherit Class ProgramTest
     Private ReadOnly made As New List(Of String)
 
     Shared Sub New()
-        ' The runner, done, makes a timer on the thread pool while Mono shuts down; were it Mono's first
-        ' timer, its start would abort the run after the tests passed. So the first timer is made here.
+        ' Mono aborts a run whose first timer is made as it shuts down, as the runner's would be.
         Threading.Tasks.Task.Delay(1).Wait()
     End Sub
 
-    ''' <summary>A new temporary folder holding the named files (a name may lead through a subfolder).</summary>
-    Protected Function NewFolder(ParamArray fileNames() As String) As String
+    ''' <summary>A new temporary folder; each named file (maybe in a subfolder) holds its own name.</summary>
+    Protected Function NewFolder(ParamArray names() As String) As String
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         made.Add(folder)
         Directory.CreateDirectory(folder)
-        For Each name In fileNames
-            Dim file = Path.Combine(folder, name)
-            Directory.CreateDirectory(Path.GetDirectoryName(file))
-            IO.File.WriteAllText(file, Path.GetFileName(name))
+        For Each name In names
+            Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(folder, name)))
+            File.WriteAllText(Path.Combine(folder, name), Path.GetFileName(name))
         Next
         Return folder
     End Function
 
-    ''' <summary>Where the program puts a file or folder of its own; removed after the test.</summary>
+    ''' <summary>A file or folder beside the exe, removed after the test.</summary>
     Protected Function Installed(name As String) As String
         made.Add(Path.Combine(Application.StartupPath, name))
         Return made.Last()
@@ -42,14 +37,11 @@ Public MustInherit Class ProgramTest
     End Sub
 
     ''' <summary>
-    ''' Runs the program's own Main. A timer answers each dialog the program opens, in turn with the
-    ''' given answers and then with OK, noting its message; otherwise it runs the step on the window
-    ''' once and closes the window. The step holds no assertion: those follow once Main returns.
+    ''' Runs the program's Main. A timer notes and answers each dialog, with the given answers and then OK,
+    ''' and else has the window take the step once and close. Assertions come after Main returns.
     ''' </summary>
     Protected Function RunMain(stepOnWindow As Action(Of frmCapNhatChuongTrinh), ParamArray answers() As DialogResult) As List(Of String)
-        Dim messages As New List(Of String)
-        Dim answered As New HashSet(Of Form)
-        Dim stepped = False
+        Dim messages As New List(Of String), answered As New HashSet(Of Form), stepped = False
         Using timer As New Timer With {.Interval = 200}
             AddHandler timer.Tick,
                 Sub()
@@ -57,23 +49,23 @@ Public MustInherit Class ProgramTest
                     Dim dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f IsNot window AndAlso f.Visible AndAlso Not answered.Contains(f))
                     If dialog IsNot Nothing Then
                         answered.Add(dialog)
-                        ' Mono's message box keeps its text in this field of its own.
-                        Dim message = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-                        If message Is Nothing Then
-                            ' The folder browser: its OK takes the folder selected in it.
+                        ' Mono's message box keeps its text in a field of its own; the folder browser has none.
+                        Dim text = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        If text Is Nothing Then
                             messages.Add(dialog.Text)
                             CType(dialog.AcceptButton, Button).PerformClick()
                         Else
-                            messages.Add(CStr(message.GetValue(dialog)))
+                            messages.Add(CStr(text.GetValue(dialog)))
                             dialog.DialogResult = If(messages.Count <= answers.Length, answers(messages.Count - 1), DialogResult.OK)
                         End If
                     ElseIf window IsNot Nothing AndAlso Not stepped Then
                         stepped = True
-                        ' Run outside the tick: a tick does not come again while one is running.
-                        window.BeginInvoke(Sub()
-                                               stepOnWindow(window)
-                                               window.Close()
-                                           End Sub)
+                        ' Outside the tick, since no tick comes while one runs.
+                        window.BeginInvoke(
+                            Sub()
+                                stepOnWindow(window)
+                                window.Close()
+                            End Sub)
                     End If
                 End Sub
             timer.Start()
