@@ -10,7 +10,8 @@ Public MustInherit Class ProgramTest
     Private ReadOnly made As New List(Of String)
 
     Shared Sub New()
-        ' Mono aborts a run whose first timer is made as it shuts down, as the runner's would be.
+        ' xunit's runner makes a timer while Mono shuts down after the run; were it the first timer of
+        ' the process, Mono would abort with the tests passed. So the first timer is made here.
         Threading.Tasks.Task.Delay(1).Wait()
     End Sub
 
