@@ -23,22 +23,22 @@ Public Class frmCapNhatChuongTrinh
 
 
     ''' <summary>
-    ''' Paths are saved only after CapNhat returns; an exception while copying goes to the Catch and
-    ''' leaves Config.ini unchanged.
+    ''' Paths are saved only after CapNhat returns True; declining to end the accounting program, or an
+    ''' exception while copying (which goes to the Catch), leaves Config.ini unchanged.
     ''' </summary>
     Private Sub btnCapNhat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCapNhat.Click
         Try
             sThuMucChuongTrinhTrenMayChu = txtThuMucChuongTrinhTrenMayChu.Text
             sThuMucBaoCaoTrenMayChu = txtThuMucBaoCaoTrenMayChu.Text
 
-            CapNhat()
+            If Not CapNhat() Then Exit Sub
             ChangeSystemInfo()
             MsgBox("Hoàn tất!!!", MsgBoxStyle.Information)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
     End Sub
-    Private Sub CapNhat()
+    Private Function CapNhat() As Boolean
         Dim sThuMucChuongTrinhTrenMayTinh = Application.StartupPath
         'Copy thu muc chuong trinh tren may chu ve 
         If txtThuMucChuongTrinhTrenMayChu.Text.Length > 0 Then
@@ -69,7 +69,7 @@ Public Class frmCapNhatChuongTrinh
                         objProcess.Kill()
                     Else
                         MsgBox("Không thể cập nhật khi chương trình đang thực hiện. Vui lòng tắt chương trình kế toán trước khi thực hiện!!!", MsgBoxStyle.Information)
-                        Exit Sub
+                        Return False
                     End If
                 Else
                     If files.IndexOf(objProcess.ProcessName.ToUpper & ".EXE") >= 0 Then
@@ -88,7 +88,8 @@ Public Class frmCapNhatChuongTrinh
             ' Reports go to the local folder from the BaoCao key, not under the install folder.
             ChepThuMuc(sThuMucBaoCaoTrenMayChu, sThuMucBaoCao, prg)
         End If
-    End Sub
+        Return True
+    End Function
     ''' <summary>
     ''' A missing source folder is skipped silently, existing destination files are overwritten, and
     ''' the progress bar restarts for each folder.

@@ -80,10 +80,13 @@ Public Class frmCapNhatChuongTrinhTests
         Dim program = NewFolder("capnhat-a.dll")
         Dim accounting = Path.Combine(NewFolder(), "MyTvAccounting")
         File.Copy("/bin/sleep", accounting)
+        Dim before = File.ReadAllText(ConfigPath)
         Using running = Process.Start(accounting, "600")
             Try
                 Dim messages = RunMain(Sub(w) CapNhat(w, program, ""), DialogResult.No)
                 Assert.StartsWith("Không thể cập nhật", messages(1))
+                Assert.Equal(2, messages.Count)
+                Assert.Equal(before, File.ReadAllText(ConfigPath))
                 Assert.False(running.HasExited)
                 Assert.False(File.Exists(Installed("capnhat-a.dll")))
             Finally
