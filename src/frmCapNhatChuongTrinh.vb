@@ -67,6 +67,7 @@ Public Class frmCapNhatChuongTrinh
                 If ProcessName = "MYTVACCOUNTING" Then
                     If MsgBox("Chương trình kế toán sẽ tự động tắt. Bạn đồng ý chứ?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         objProcess.Kill()
+                        objProcess.WaitForExit()
                     Else
                         MsgBox("Không thể cập nhật khi chương trình đang thực hiện. Vui lòng tắt chương trình kế toán trước khi thực hiện!!!", MsgBoxStyle.Information)
                         Return False
@@ -74,6 +75,7 @@ Public Class frmCapNhatChuongTrinh
                 Else
                     If files.IndexOf(objProcess.ProcessName.ToUpper & ".EXE") >= 0 Then
                         objProcess.Kill()
+                        objProcess.WaitForExit()
                     End If
                 End If
             Next
