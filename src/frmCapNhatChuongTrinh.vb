@@ -107,9 +107,9 @@ Public Class frmCapNhatChuongTrinh
         Me.prg.Maximum = IO.Directory.GetFiles(sSouPath).Length
         Me.prg.Value = 0
         For Each sChuongTrinh In IO.Directory.GetFiles(sSouPath)
-            ' Example: source "\\srv\app", file "\\srv\app\a.dll" and destination "C:\App" give
+            ' Example: source "\\srv\app" or "\\srv\app\", file "\\srv\app\a.dll" and destination "C:\App" give
             ' "C:\App\a.dll".
-            System.IO.File.Copy(sChuongTrinh, sChuongTrinh.Replace(sSouPath, sDesPath), True)
+            System.IO.File.Copy(sChuongTrinh, IO.Path.Combine(sDesPath, IO.Path.GetFileName(sChuongTrinh)), True)
             Me.prg.Value += 1
         Next
     End Sub

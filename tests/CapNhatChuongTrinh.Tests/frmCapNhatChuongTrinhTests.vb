@@ -58,7 +58,8 @@ Public Class frmCapNhatChuongTrinhTests
         Dim program = NewFolder("capnhat-a.dll", "BaoCaoTaiChinh/capnhat-d.rpt")
         Dim baoCao = Path.Combine(NewFolder(), "BaoCao")
         WriteConfig("[Config]", "BaoCao=" & baoCao)
-        Assert.Equal({"Hoàn tất!!!"}, RunMain(Sub(w) CapNhat(w, program, "")))
+        ' A folder typed with a separator at its end, too.
+        Assert.Equal({"Hoàn tất!!!"}, RunMain(Sub(w) CapNhat(w, program & Path.DirectorySeparatorChar, "")))
         Assert.True(File.Exists(Installed("capnhat-a.dll")))
         Assert.True(File.Exists(Path.Combine(Installed("BaoCaoTaiChinh"), "capnhat-d.rpt")))
         Assert.False(Directory.Exists(Installed("TT60")))
