@@ -12,7 +12,7 @@ Partial Public Class frmCapNhatChuongTrinh
     End Sub
 
     Friend WithEvents Label1 As System.Windows.Forms.Label
-    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btnThoat As System.Windows.Forms.Button
     Friend WithEvents btnCapNhat As System.Windows.Forms.Button
     Friend WithEvents txtThuMucChuongTrinhTrenMayChu As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
@@ -32,7 +32,7 @@ Partial Public Class frmCapNhatChuongTrinh
         Me.txtThuMucChuongTrinhTrenMayChu = New System.Windows.Forms.TextBox
         Me.btnChonThuMucChuongTrinh = New System.Windows.Forms.Button
         Me.Label1 = New System.Windows.Forms.Label
-        Me.Button2 = New System.Windows.Forms.Button
+        Me.btnThoat = New System.Windows.Forms.Button
         Me.btnCapNhat = New System.Windows.Forms.Button
         Me.Label2 = New System.Windows.Forms.Label
         Me.btnChonThuMucBaocao = New System.Windows.Forms.Button
@@ -66,13 +66,13 @@ Partial Public Class frmCapNhatChuongTrinh
         Me.Label1.TabIndex = 2
         Me.Label1.Text = "Đường dẫn đến thư mục chương trình (application) trên máy chủ:"
         '
-        'Button2
+        'btnThoat
         '
-        Me.Button2.Location = New System.Drawing.Point(192, 112)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(72, 23)
-        Me.Button2.TabIndex = 1
-        Me.Button2.Text = "&Thoát"
+        Me.btnThoat.Location = New System.Drawing.Point(192, 112)
+        Me.btnThoat.Name = "btnThoat"
+        Me.btnThoat.Size = New System.Drawing.Size(72, 23)
+        Me.btnThoat.TabIndex = 1
+        Me.btnThoat.Text = "&Thoát"
         '
         'btnCapNhat
         '
@@ -123,7 +123,7 @@ Partial Public Class frmCapNhatChuongTrinh
         Me.Controls.Add(Me.btnChonThuMucBaocao)
         Me.Controls.Add(Me.txtThuMucBaoCaoTrenMayChu)
         Me.Controls.Add(Me.btnCapNhat)
-        Me.Controls.Add(Me.Button2)
+        Me.Controls.Add(Me.btnThoat)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.btnChonThuMucChuongTrinh)
         Me.Controls.Add(Me.txtThuMucChuongTrinhTrenMayChu)

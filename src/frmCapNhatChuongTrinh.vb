@@ -134,7 +134,7 @@ Public Class frmCapNhatChuongTrinh
     ''' <summary>
     ''' End stops the process at once.
     ''' </summary>
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
+    Private Sub btnThoat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnThoat.Click
         End
     End Sub
 
